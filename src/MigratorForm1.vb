@@ -1,0 +1,518 @@
+Partial Public Class MigratorForm1
+	Inherits Form
+
+	''' <summary>
+	''' Every helper here takes Object and uses DirectCast, which never converts. The argument
+	''' must already be the named type or derive from it, otherwise InvalidCastException is
+	''' thrown. Nothing casts to Nothing, and the member access that follows then throws
+	''' NullReferenceException.
+	''' </summary>
+	Friend Shared Function GetCollectionBaseCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, CollectionBase).Count
+	End Function
+
+	Friend Shared Function GetPickListItemAt(ByVal instance As Object, ByVal index As Integer) As Object
+		' Bounds are checked by the collection's own indexer. Loop from 0 to
+		' GetCollectionBaseCount minus 1, for example 0 to 4 for five items.
+		Return DirectCast(instance, Act.Framework.PickLists.PickListItemCollection)(index)
+	End Function
+
+	Friend Shared Function GetPickListItemValue(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.PickLists.PickListItem).Value
+	End Function
+
+	Friend Shared Function GetPickListItemDescription(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.PickLists.PickListItem).Description
+	End Function
+
+	''' <summary>
+	''' The value returned by the collection's Add is passed back boxed as Object.
+	''' </summary>
+	Friend Shared Function AddPickListItem(ByVal instance As Object, ByVal item As Object) As Object
+		Return DirectCast(instance, Act.Framework.PickLists.PickListItemCollection).Add(DirectCast(item, Act.Framework.PickLists.PickListItem))
+	End Function
+
+	Friend Shared Function GetHistoryTypeCount(ByVal instance As Object) As Integer
+		' Generic lists do not cast across element types. Only a List(Of HistoryType) passes
+		' here; a List(Of Object) with the same items throws InvalidCastException. The same
+		' holds for every List(Of T) and DataList(Of T) helper in this class.
+		Return DirectCast(instance, List(Of Act.Framework.Histories.HistoryType)).Count
+	End Function
+
+	Friend Shared Function GetHistoryTypeName(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.Histories.HistoryType).Name
+	End Function
+
+	Friend Shared Function GetHistoryTypeClearType(ByVal instance As Object) As Act.Framework.Histories.HistoryClearType
+		Return DirectCast(instance, Act.Framework.Histories.HistoryType).ClearType
+	End Function
+
+	Friend Shared Function GetHistoryTypeDescription(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.Histories.HistoryType).Description
+	End Function
+
+	Friend Shared Function IsHistoryTypeDefault(ByVal instance As Object) As Boolean
+		Return DirectCast(instance, Act.Framework.Histories.HistoryType).IsDefault
+	End Function
+
+	Friend Shared Function GetActivityTypeDescription(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.Activities.ActivityType).Description
+	End Function
+
+	Friend Shared Function GetActivityTypeImage(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.Activities.ActivityType).Image
+	End Function
+
+	Friend Shared Function IsActivityTypeActive(ByVal instance As Object) As Boolean
+		Return DirectCast(instance, Act.Framework.Activities.ActivityType).IsActive
+	End Function
+
+	''' <summary>
+	''' ToArray returns a new array holding the same elements. Setting IsDefault through
+	''' SetBareCustomHistoryTypeIsDefault on an array element also changes the object in the
+	''' source list.
+	''' </summary>
+	Friend Shared Function ToBareCustomHistoryTypeArray(ByVal instance As Object) As Object
+		Return DirectCast(instance, List(Of Act.Framework.Activities.BareCustomHistoryType)).ToArray()
+	End Function
+
+	''' <summary>
+	''' The value must be a System.Drawing.Image or a subclass such as Bitmap. Nothing passes
+	''' the cast and is stored as is.
+	''' </summary>
+	Friend Shared Sub SetActivityTypeImage(ByVal instance As Object, ByVal value As Object)
+		DirectCast(instance, Act.Framework.Activities.ActivityType).Image = DirectCast(value, Image)
+	End Sub
+
+	Friend Shared Function GetActivityTypeId(ByVal instance As Object) As Integer
+		Return DirectCast(instance, Act.Framework.Activities.ActivityType).ActivityTypeId
+	End Function
+
+	Friend Shared Sub SetBareCustomHistoryTypeIsDefault(ByVal instance As Object, ByVal value As Boolean)
+		DirectCast(instance, Act.Framework.Activities.BareCustomHistoryType).IsDefault = value
+	End Sub
+
+	Friend Shared Function GetBareCustomHistoryTypeName(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.Activities.BareCustomHistoryType).Name
+	End Function
+
+	Friend Shared Function GetBareCustomHistoryTypeDescription(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.Activities.BareCustomHistoryType).Description
+	End Function
+
+	Friend Shared Function IsBareCustomHistoryTypeDefault(ByVal instance As Object) As Boolean
+		Return DirectCast(instance, Act.Framework.Activities.BareCustomHistoryType).IsDefault
+	End Function
+
+	Friend Shared Function GetHistoryListItem(ByVal instance As Object, ByVal index As Integer) As Object
+		Return DirectCast(instance, Act.Framework.Histories.HistoryList)(index)
+	End Function
+
+	Friend Shared Function GetHistoryId(ByVal instance As Object) As Guid
+		Return DirectCast(instance, Act.Framework.Histories.History).ID
+	End Function
+
+	Friend Shared Function GetHistories2(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActFramework).Histories
+	End Function
+
+	''' <summary>
+	''' The criteria arrays must be built with their real element types. HistorySortCriteria()
+	''' and IFilterCriteria() accept arrays whose elements derive from or implement those types.
+	''' An Object() array holding valid criteria still fails the cast with InvalidCastException.
+	''' </summary>
+	Friend Shared Function QueryHistories(ByVal instance As Object, ByVal sortCriteria As Object, ByVal company As Object, ByVal aggregation As Act.Framework.ComponentModel.AggregationType, ByVal filterCriteria As Object, ByVal flag As Boolean) As Object
+		Return DirectCast(instance, Act.Framework.Histories.HistoryManager).GetHistories(DirectCast(sortCriteria, Act.Framework.Histories.HistorySortCriteria()), DirectCast(company, Act.Framework.Companies.Company), aggregation, DirectCast(filterCriteria, Act.Framework.IFilterCriteria()), flag)
+	End Function
+
+	''' <summary>
+	''' Any object not derived from MarshalByValueComponent throws InvalidCastException here.
+	''' The instance must not be used after this call.
+	''' </summary>
+	Friend Shared Sub ReleaseComponent(ByVal instance As Object)
+		DirectCast(instance, System.ComponentModel.MarshalByValueComponent).Dispose()
+	End Sub
+
+	Friend Shared Function GetStringListCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, List(Of String)).Count
+	End Function
+
+	''' <summary>
+	''' String.ToString returns the same instance. This call only enforces that the argument is
+	''' a String, and it throws NullReferenceException on Nothing.
+	''' </summary>
+	Friend Shared Function GetStringText(ByVal instance As Object) As Object
+		Return DirectCast(instance, String).ToString()
+	End Function
+
+	Friend Shared Function GetHistoryCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, List(Of Act.Framework.Histories.History)).Count
+	End Function
+
+	Friend Shared Function GetHistoryRegarding(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.Histories.History).Regarding
+	End Function
+
+	Friend Shared Function GetActivities(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActFramework).Activities
+	End Function
+
+	''' <summary>
+	''' filterCriteria must be an IActivityFilterCriteria array, or an array of a type that
+	''' implements it; an Object() array is rejected. Nothing here checks that startDate is
+	''' before endDate.
+	''' </summary>
+	Friend Shared Function QueryActivityList(ByVal instance As Object, ByVal sortCriteria As Object, ByVal filterCriteria As Object, ByVal startDate As DateTime, ByVal endDate As DateTime) As Object
+		Return DirectCast(instance, Act.Framework.Activities.ActivityManager).GetActivityList(DirectCast(sortCriteria, Act.Framework.Activities.ActivitySortCriteria), DirectCast(filterCriteria, Act.Framework.Activities.IActivityFilterCriteria()), startDate, endDate)
+	End Function
+
+	''' <summary>
+	''' activityIds must be a Guid array. A List(Of Guid) or an IEnumerable is not converted and
+	''' throws InvalidCastException.
+	''' </summary>
+	Friend Shared Function QueryActivityInstances(ByVal instance As Object, ByVal activityIds As Object) As Object
+		Return DirectCast(instance, Act.Framework.Activities.ActivityManager).GetActivityInstancesByActivityId(DirectCast(activityIds, Guid()))
+	End Function
+
+	''' <summary>
+	''' WriteAllText creates the file or overwrites it completely and writes UTF-8 without a
+	''' byte order mark. A missing folder throws DirectoryNotFoundException instead of being
+	''' created.
+	''' </summary>
+	Friend Shared Sub WriteTextFile(ByVal path As Object, ByVal contents As Object)
+		System.IO.File.WriteAllText(DirectCast(path, String), DirectCast(contents, String))
+	End Sub
+
+	''' <summary>
+	''' Process.Start returns Nothing when no new process is started, so callers must test the
+	''' result before using it as a Process. Quoting inside the arguments string is the caller's
+	''' job. With the .NET Framework default of shell execute, fileName may also be a document
+	''' or a URL handled by its associated program.
+	''' </summary>
+	Friend Shared Function StartProcess(ByVal fileName As Object, ByVal arguments As Object) As Object
+		Return Process.Start(DirectCast(fileName, String), DirectCast(arguments, String))
+	End Function
+
+	Friend Shared Function GetActivityListCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, Act.Framework.Activities.ActivityList).Count
+	End Function
+
+	Friend Shared Function GetActivityListItem(ByVal instance As Object, ByVal index As Integer) As Object
+		Return DirectCast(instance, Act.Framework.Activities.ActivityList)(index)
+	End Function
+
+	Friend Shared Function IsActivityCleared(ByVal instance As Object) As Boolean
+		Return DirectCast(instance, Act.Framework.Activities.Activity).IsCleared
+	End Function
+
+	Friend Shared Function GetActivityClearedDates(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.Activities.Activity).ClearedDates
+	End Function
+
+	Friend Shared Function GetActivityId(ByVal instance As Object) As Guid
+		Return DirectCast(instance, Act.Framework.Activities.Activity).ActivityId
+	End Function
+
+	Friend Shared Function GetActivityCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, List(Of Act.Framework.Activities.Activity)).Count
+	End Function
+
+	Friend Shared Function GetActivityRegarding(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.Activities.Activity).Regarding
+	End Function
+
+	''' <summary>
+	''' Delete only marks a row as Deleted until AcceptChanges runs, except for a row still in
+	''' the Added state, which leaves the table at once. Reading fields of a row marked Deleted
+	''' throws DeletedRowInaccessibleException, and the table's row count does not drop until
+	''' changes are accepted.
+	''' </summary>
+	Friend Shared Sub DeleteDataRow(ByVal instance As Object)
+		DirectCast(instance, DataRow).Delete()
+	End Sub
+
+	Friend Shared Function GetActivitySeriesCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesList).Count
+	End Function
+
+	Friend Shared Function GetActivitySeriesAt(ByVal instance As Object, ByVal index As Integer) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesList)(index)
+	End Function
+
+	Friend Shared Function GetActivitySeriesName(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeries).Name
+	End Function
+
+	''' <summary>
+	''' Nothing passes the cast and is assigned unchanged. Any value other than a String, such
+	''' as a boxed number, throws InvalidCastException.
+	''' </summary>
+	Friend Shared Sub SetActivitySeriesName(ByVal instance As Object, ByVal value As Object)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeries).Name = DirectCast(value, String)
+	End Sub
+
+	Friend Shared Function IsActivitySeriesPrivate(ByVal instance As Object) As Boolean
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeries).IsPrivate
+	End Function
+
+	Friend Shared Sub SetActivitySeriesPrivate(ByVal instance As Object, ByVal value As Boolean)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeries).IsPrivate = value
+	End Sub
+
+	Friend Shared Function GetActivitySeriesDescription(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeries).Description
+	End Function
+
+	Friend Shared Sub SetActivitySeriesDescription(ByVal instance As Object, ByVal value As Object)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeries).Description = DirectCast(value, String)
+	End Sub
+
+	Friend Shared Function GetActivitySeriesManagerName(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeries).ManagerName
+	End Function
+
+	Friend Shared Sub SetActivitySeriesManagerName(ByVal instance As Object, ByVal value As Object)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeries).ManagerName = DirectCast(value, String)
+	End Sub
+
+	Friend Shared Function GetActivitySeriesItems(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeries).Items
+	End Function
+
+	Friend Shared Function GetActivitySeriesItemCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItemList).Count
+	End Function
+
+	Friend Shared Function GetActivitySeriesItemAt(ByVal instance As Object, ByVal index As Integer) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItemList)(index)
+	End Function
+
+	''' <summary>
+	''' The offset and its period belong together. Copy both through the two setters so the item
+	''' keeps the same spacing from its anchor.
+	''' </summary>
+	Friend Shared Function GetActivitySeriesItemAnchorOffset(ByVal instance As Object) As Integer
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).AnchorOffset
+	End Function
+
+	''' <summary>
+	''' This returns the enum typed instead of boxed as Object, so callers can compare it
+	''' directly without a cast.
+	''' </summary>
+	Friend Shared Function GetActivitySeriesItemAnchorOffsetPeriod(ByVal instance As Object) As Act.Framework.ActivitySeries.AnchorOffsetPeriod
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).AnchorOffsetPeriod
+	End Function
+
+	Friend Shared Function GetActivitySeriesItemRegarding(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Regarding
+	End Function
+
+	Friend Shared Function GetActivitySeriesKey(ByVal instance As Object) As Guid
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeries).Key
+	End Function
+
+	Friend Shared Function GetActivitySeriesItemContacts(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).ActivityContacts
+	End Function
+
+	''' <summary>
+	''' This replaces the item's whole contact collection instead of merging into it.
+	''' </summary>
+	Friend Shared Sub SetActivitySeriesItemContacts(ByVal instance As Object, ByVal value As Object)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).ActivityContacts = DirectCast(value, Act.Framework.Activities.ActivityContactCollection)
+	End Sub
+
+	Friend Shared Sub SetActivitySeriesItemAnchorOffset(ByVal instance As Object, ByVal value As Integer)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).AnchorOffset = value
+	End Sub
+
+	Friend Shared Sub SetActivitySeriesItemAnchorOffsetPeriod(ByVal instance As Object, ByVal value As Act.Framework.ActivitySeries.AnchorOffsetPeriod)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).AnchorOffsetPeriod = value
+	End Sub
+
+	''' <summary>
+	''' Color is a value type, so the caller gets a copy. Changing that copy does not touch the
+	''' item until it is written back through SetActivitySeriesItemBannerColor.
+	''' </summary>
+	Friend Shared Function GetActivitySeriesItemBannerColor(ByVal instance As Object) As Color
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).BannerColor
+	End Function
+
+	Friend Shared Sub SetActivitySeriesItemBannerColor(ByVal instance As Object, ByVal value As Color)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).BannerColor = value
+	End Sub
+
+	Friend Shared Function GetActivitySeriesItemDuration(ByVal instance As Object) As Integer
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Duration
+	End Function
+
+	Friend Shared Sub SetActivitySeriesItemDuration(ByVal instance As Object, ByVal value As Integer)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Duration = value
+	End Sub
+
+	Friend Shared Function IsActivitySeriesItemAlarmed(ByVal instance As Object) As Boolean
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).IsAlarmed
+	End Function
+
+	Friend Shared Sub SetActivitySeriesItemAlarmed(ByVal instance As Object, ByVal value As Boolean)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).IsAlarmed = value
+	End Sub
+
+	Friend Shared Function IsActivitySeriesItemNoWeekends(ByVal instance As Object) As Boolean
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).IsNoWeekends
+	End Function
+
+	Friend Shared Sub SetActivitySeriesItemNoWeekends(ByVal instance As Object, ByVal value As Boolean)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).IsNoWeekends = value
+	End Sub
+
+	Friend Shared Function IsActivitySeriesItemTimeless(ByVal instance As Object) As Boolean
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).IsTimeless
+	End Function
+
+	Friend Shared Sub SetActivitySeriesItemTimeless(ByVal instance As Object, ByVal value As Boolean)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).IsTimeless = value
+	End Sub
+
+	Friend Shared Function GetActivitySeriesItemLeadMinutes(ByVal instance As Object) As Integer
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).LeadMinutes
+	End Function
+
+	Friend Shared Sub SetActivitySeriesItemLeadMinutes(ByVal instance As Object, ByVal value As Integer)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).LeadMinutes = value
+	End Sub
+
+	Friend Shared Function GetActivitySeriesItemOrganizer(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Organizer
+	End Function
+
+	Friend Shared Function GetCalendarDelegateGrantorName(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.CalendarDelegates.CalendarDelegateGrantor).Name
+	End Function
+
+	Friend Shared Sub SetActivitySeriesItemOrganizer(ByVal instance As Object, ByVal value As Object)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Organizer = DirectCast(value, Act.Framework.CalendarDelegates.CalendarDelegateGrantor)
+	End Sub
+
+	Friend Shared Function GetActivitySeriesItemPriority(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Priority
+	End Function
+
+	''' <summary>
+	''' The value must already be an ActivityPriority. A boxed Integer or a String naming a
+	''' priority is not converted and throws InvalidCastException.
+	''' </summary>
+	Friend Shared Sub SetActivitySeriesItemPriority(ByVal instance As Object, ByVal value As Object)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Priority = DirectCast(value, Act.Framework.Activities.ActivityPriority)
+	End Sub
+
+	Friend Shared Sub SetActivitySeriesItemRegarding(ByVal instance As Object, ByVal value As Object)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Regarding = DirectCast(value, String)
+	End Sub
+
+	Friend Shared Function GetActivitySeriesItemType(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Type
+	End Function
+
+	Friend Shared Sub SetActivitySeriesItemType(ByVal instance As Object, ByVal value As Object)
+		DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Type = DirectCast(value, Act.Framework.Activities.ActivityType)
+	End Sub
+
+	Friend Shared Function GetActivitySeriesItemKey(ByVal instance As Object) As Guid
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItem).Key
+	End Function
+
+	''' <summary>
+	''' The item must be an ActivitySeriesItem. The Integer result is whatever the list's Add
+	''' returns.
+	''' </summary>
+	Friend Shared Function AddActivitySeriesItem(ByVal instance As Object, ByVal item As Object) As Integer
+		Return DirectCast(instance, Act.Framework.ActivitySeries.ActivitySeriesItemList).Add(DirectCast(item, Act.Framework.ActivitySeries.ActivitySeriesItem))
+	End Function
+
+	Friend Shared Function GetCustomEntityDescriptorName(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.CustomEntities.CustomEntityDescriptor).Name
+	End Function
+
+	Friend Shared Function GetCustomEntityDescriptorCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, List(Of Act.Framework.CustomEntities.CustomEntityDescriptor)).Count
+	End Function
+
+	''' <summary>
+	''' ReadOnlyCollectionBase and CollectionBase are separate bases. A collection derived from
+	''' one fails in the count helper for the other, so use the helper that matches the
+	''' collection's base class.
+	''' </summary>
+	Friend Shared Function GetReadOnlyCollectionCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, ReadOnlyCollectionBase).Count
+	End Function
+
+	Friend Shared Function GetFieldDescriptorAt(ByVal instance As Object, ByVal index As Integer) As Object
+		Return DirectCast(instance, Act.Framework.Database.FieldDescriptorCollection)(index)
+	End Function
+
+	Friend Shared Function GetFieldDescriptorId(ByVal instance As Object) As Guid
+		Return DirectCast(instance, Act.Framework.Database.FieldDescriptor).Id
+	End Function
+
+	Friend Shared Function GetFieldDescriptorDataType(ByVal instance As Object) As Act.Framework.Database.FieldDataType
+		Return DirectCast(instance, Act.Framework.Database.FieldDescriptor).FieldDataType
+	End Function
+
+	Friend Shared Function GetColumnCalcDefinition(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.MetaData.Column).CalcDefinition
+	End Function
+
+	Friend Shared Function GetColumnCalcDisplay(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.MetaData.Column).CalcDisplay
+	End Function
+
+	Friend Shared Function GetColumnDataType(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.MetaData.Column).DataType
+	End Function
+
+	Friend Shared Function GetDataTypeEnum(ByVal instance As Object) As Act.Framework.MetaData.DataTypeEnum
+		Return DirectCast(instance, Act.Framework.MetaData.DataType).DataTypeEnum
+	End Function
+
+	Friend Shared Sub ApplyGeneralSetting(ByVal first As Object, ByVal second As Object, ByVal third As Object)
+		General.WckUZ8LqPt(first, second, third)
+	End Sub
+
+	Friend Shared Function GetCustomEntityDisplayName(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.CustomEntities.CustomEntityDescriptor).DisplayName
+	End Function
+
+	Friend Shared Function GetCustomEntityParent(ByVal instance As Object) As Act.Framework.CustomEntities.ParentEntity
+		Return DirectCast(instance, Act.Framework.CustomEntities.CustomEntityDescriptor).ParentEntity
+	End Function
+
+	Friend Shared Function GetCustomEntityDescription(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.CustomEntities.CustomEntityDescriptor).Description
+	End Function
+
+	Friend Shared Function GetMutableEntityFieldDescriptors(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.MutableEntities.MutableEntityManager).GetFieldDescriptors()
+	End Function
+
+	Friend Shared Function GetManagedCustomSubEntity(ByVal instance As Object) As Object
+		Return DirectCast(instance, Act.Framework.CustomEntities.CustomEntityManager(Of Act.Framework.CustomEntities.CustomSubEntity)).ManagedEntity
+	End Function
+
+	''' <summary>
+	''' The index is a column ordinal, not a name. A database null comes back as DBNull.Value,
+	''' not Nothing, so compare against DBNull before casting the result.
+	''' </summary>
+	Friend Shared Function GetDataRowItem(ByVal instance As Object, ByVal index As Integer) As Object
+		Return DirectCast(instance, DataRow)(index)
+	End Function
+
+	Friend Shared Function GetCustomSubEntityListCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, Act.Shared.Collections.DataList(Of Act.Framework.CustomEntities.CustomSubEntity)).Count
+	End Function
+
+	Friend Shared Function GetDBFieldDescriptorCount(ByVal instance As Object) As Integer
+		Return DirectCast(instance, List(Of Act.Framework.ComponentModel.DBFieldDescriptor)).Count
+	End Function
+
+End Class
