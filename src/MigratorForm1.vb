@@ -515,4 +515,113 @@ Partial Public Class MigratorForm1
 		Return DirectCast(instance, List(Of Act.Framework.ComponentModel.DBFieldDescriptor)).Count
 	End Function
 
+	Private pairs As ControlPair()
+	Friend CustomEntityQuery As String = ""
+
+	''' <summary>
+	''' The start: the licence check stays in force, and only an activated licence opens the window.
+	''' </summary>
+	Public Shared Sub Main()
+		AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf OnUnhandledException
+		Dim license = ReadLicenseInstance()
+		InitializeLicense(license)
+		If Not ReadIsActivated(license) Then
+			ShowMessage("Migrator4Act is not activated.")
+			ExitApplication()
+			Return
+		End If
+		Application.EnableVisualStyles()
+		Dim form As New MigratorForm1()
+		Application.Run(form)
+		DisposeForm(form, True)
+	End Sub
+
+	Private Shared Sub OnUnhandledException(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs)
+		ShowMessage(e.ExceptionObject.ToString() & If(ReadIsTerminating(e), vbCrLf & "Migrator4Act ends now.", ""))
+	End Sub
+
+	Private Sub MigratorForm1_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+		Dim location = ReadAssemblyLocation(ReadExecutingAssembly())
+		Dim version = ReadFileVersionInfo(location)
+		Dim attributes As Object() = ReadCustomAttributes(LoadAssemblyFrom(Path.Combine(Path.GetDirectoryName(location), "Act.Framework.dll")), GetType(Reflection.AssemblyInformationalVersionAttribute), False)
+		Text = String.Format("Migrator4Act {0}.{1}.{2}.{3} - Act.Framework {4}", ReadFileMajorPart(version), ReadFileMinorPart(version),
+			ReadFileBuildPart(version), ReadFilePrivatePart(version), If(attributes.Length > 0, ReadInformationalVersion(attributes(0)), "unknown"))
+		txtSourcePath.Text = GetSetting("Migrator4Act", "Paths", "Source", "")
+		txtDestinationPath.Text = GetSetting("Migrator4Act", "Paths", "Destination", "")
+		pairs = {New ControlPair With {.FirstControl = ReadCustomEntitiesCheckbox(Me), .SecondControl = ReadCustomEntityQueryButton(Me)},
+			New ControlPair With {.FirstControl = ReadLimitedAccessCheckbox(Me), .SecondControl = ReadSelectGroupsButton(Me)}}
+		For Each pair In pairs
+			AddHandler DirectCast(pair.FirstControl, CheckBox).CheckedChanged, AddressOf EnablePairedControls
+		Next
+		EnablePairedControls(Me, EventArgs.Empty)
+	End Sub
+
+	''' <summary>
+	''' Each pair's button is enabled only while its check box is checked.
+	''' </summary>
+	Private Sub EnablePairedControls(ByVal sender As Object, ByVal e As EventArgs)
+		For Each pair In pairs
+			pair.SecondControl.Enabled = DirectCast(pair.FirstControl, CheckBox).Checked
+		Next
+	End Sub
+
+	Private Sub cmdBrowse_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdBrowseSource.Click, cmdBrowseDestination.Click
+		Dim box = If(sender Is cmdBrowseSource, txtSourcePath, txtDestinationPath)
+		Using dialog As New OpenFileDialog With {.FileName = box.Text, .CheckFileExists = False}
+			If dialog.ShowDialog(Me) = DialogResult.OK Then box.Text = dialog.FileName
+		End Using
+	End Sub
+
+	Private Sub cmdCustomEntityQuery_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCustomEntityQuery.Click
+		Dim dialog As New frmQuery()
+		dialog.txtQuery.Text = CustomEntityQuery
+		If dialog.ShowDialog(Me) = DialogResult.OK Then CustomEntityQuery = CStr(ReadTextBoxText(ReadQueryTextBox(dialog)))
+		DisposeResource(dialog)
+	End Sub
+
+	Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdClose.Click
+		CloseForm(Me)
+	End Sub
+
+	''' <summary>
+	''' One entry of the log: what happened, up to four parts (kind, source key, destination key,
+	''' name) and when.
+	''' </summary>
+	Friend Class ValueProvider
+		Private ReadOnly value, first, second, third, fourth As Object
+		Private ReadOnly timestamp As DateTimeOffset = DateTimeOffset.Now
+
+		Friend Sub New(ByVal value As Object, Optional ByVal first As Object = Nothing, Optional ByVal second As Object = Nothing, Optional ByVal third As Object = Nothing, Optional ByVal fourth As Object = Nothing)
+			Me.value = value
+			Me.first = first
+			Me.second = second
+			Me.third = third
+			Me.fourth = fourth
+		End Sub
+
+		Friend Function GetValue() As Object
+			Return value
+		End Function
+
+		Friend Function GetFirst() As Object
+			Return first
+		End Function
+
+		Friend Function GetSecond() As Object
+			Return second
+		End Function
+
+		Friend Function GetThird() As Object
+			Return third
+		End Function
+
+		Friend Function GetFourth() As Object
+			Return fourth
+		End Function
+
+		Friend Function GetTimestamp() As DateTimeOffset
+			Return timestamp
+		End Function
+	End Class
+
 End Class
