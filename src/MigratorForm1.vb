@@ -583,6 +583,128 @@ Partial Public Class MigratorForm1
 		CloseForm(Me)
 	End Sub
 
+	Friend Shared ReadOnly LogPath As String = Path.Combine(Path.GetTempPath(), "Migrator4Act.log")
+	Private log As List(Of ValueProvider)
+	Private errors As List(Of String)
+
+	Private Sub cmdMigrate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdMigrate.Click
+		Dim refusal = Migrate()
+		If refusal IsNot Nothing Then ShowMessage(refusal)
+	End Sub
+
+	''' <summary>
+	''' Copies the source database into the destination and writes the log. Returns why it was
+	''' refused, or Nothing once it has run.
+	''' </summary>
+	Friend Function Migrate() As String
+		If txtSourcePath.Text = "" OrElse txtDestinationPath.Text = "" Then Return "Choose a source and a destination database first."
+		Dim started = Date.Now
+		DeleteFile(LogPath)
+		ApplyGeneralSetting("Paths", "Source", txtSourcePath.Text)
+		ApplyGeneralSetting("Paths", "Destination", txtDestinationPath.Text)
+		log = New List(Of ValueProvider)()
+		errors = New List(Of String)()
+		Dim source As New ActFramework()
+		Dim destination As New ActFramework()
+		source.LogOn(txtSourcePath.Text)
+		destination.LogOn(txtDestinationPath.Text)
+		Dim steps As Action(Of ActFramework, ActFramework)() = {AddressOf CopyPickLists, AddressOf CopyHistoryTypes, AddressOf CopyActivityTypeImages}
+		For Each copyStep In steps
+			Try
+				copyStep(source, destination)
+			Catch ex As Exception
+				errors.Add(ex.Message)
+			End Try
+		Next
+		For Each framework In {source, destination}
+			LogOffFramework(framework)
+			eevAnpHafxLRSNbae0i(framework)
+		Next
+		WriteTextFile(LogPath, LogText(Date.Now - started))
+		Dim viewer As Object = Nothing
+		Try
+			viewer = StartProcess(LogPath, "")
+		Catch ex As Exception
+		End Try
+		If viewer Is Nothing Then lblLog.Text = "The log is in " & LogPath
+		Return Nothing
+	End Function
+
+	Private Function LogText(ByVal elapsed As TimeSpan) As String
+		Dim text As New System.Text.StringBuilder()
+		Dim options = From box In {ReadCustomEntitiesCheckbox(Me), ReadTestUpdateAfterEveryFieldCheckbox(Me), ReadTeamsCheckbox(Me),
+			ReadLimitedAccessCheckbox(Me), ReadDeleteAfterTransferringCheckbox(Me), ReadDisableContactDedupeCheckbox(Me)}
+			Where DirectCast(box, CheckBox).Checked Select ReadButtonText(box)
+		text.AppendLine("Options: " & String.Join(", ", options))
+		For Each entry In log
+			text.AppendLine(String.Join(vbTab, ReadWrappedTimestamp(entry), ReadWrappedValue(entry), ReadWrappedFirst(entry),
+				ReadWrappedSecond(entry), ReadWrappedThird(entry), ReadWrappedFourth(entry)))
+		Next
+		For i = 0 To GetStringListCount(errors) - 1
+			text.AppendLine("Error: " & CStr(GetStringText(errors(i))))
+		Next
+		text.AppendLine("Time taken: " & CStr(ConvertDoubleToText(elapsed.TotalSeconds)) & " s")
+		Return text.ToString()
+	End Function
+
+	''' <summary>
+	''' Step 1: adds the items that the destination's pick list of the same name lacks.
+	''' </summary>
+	Private Sub CopyPickLists(ByVal source As ActFramework, ByVal destination As ActFramework)
+		For Each list In source.PickLists
+			Dim target = destination.PickLists.Find(Function(l) l.Name = list.Name)
+			If target Is Nothing Then
+				log.Add(New ValueProvider("Missing in the destination", "Pick list", Nothing, Nothing, list.Name))
+				Continue For
+			End If
+			Dim values As New List(Of Object)()
+			For i = 0 To GetCollectionBaseCount(target.Items) - 1
+				values.Add(GetPickListItemValue(GetPickListItemAt(target.Items, i)))
+			Next
+			For i = 0 To GetCollectionBaseCount(list.Items) - 1
+				Dim item = GetPickListItemAt(list.Items, i)
+				If values.Contains(GetPickListItemValue(item)) Then Continue For
+				Dim index = AddPickListItem(target.Items, New PickListItem(GetPickListItemValue(item), GetPickListItemDescription(item)))
+				log.Add(New ValueProvider("Copied", "Pick list item", i, index, list.Name & ": " & CStr(GetPickListItemValue(item))))
+			Next
+		Next
+	End Sub
+
+	''' <summary>
+	''' Step 2: hands the source's custom history types to the destination.
+	''' </summary>
+	Private Sub CopyHistoryTypes(ByVal source As ActFramework, ByVal destination As ActFramework)
+		Dim types = source.Histories.HistoryTypes
+		Dim bareTypes As New List(Of BareCustomHistoryType)()
+		For i = 0 To GetHistoryTypeCount(types) - 1
+			Dim bareType As New BareCustomHistoryType(GetHistoryTypeName(types(i)), GetHistoryTypeDescription(types(i)), GetHistoryTypeClearType(types(i)))
+			SetBareCustomHistoryTypeIsDefault(bareType, IsHistoryTypeDefault(types(i)))
+			bareTypes.Add(bareType)
+		Next
+		destination.Histories.AddCustomHistoryTypes(ToBareCustomHistoryTypeArray(bareTypes))
+		For Each bareType In bareTypes
+			log.Add(New ValueProvider("Copied", "History type", Nothing, Nothing, CStr(GetBareCustomHistoryTypeName(bareType)) & ": " &
+				CStr(GetBareCustomHistoryTypeDescription(bareType)) & If(IsBareCustomHistoryTypeDefault(bareType), " (default)", "")))
+		Next
+	End Sub
+
+	''' <summary>
+	''' Step 3: gives the destination's activity types the images of the source's active types of
+	''' the same name.
+	''' </summary>
+	Private Sub CopyActivityTypeImages(ByVal source As ActFramework, ByVal destination As ActFramework)
+		For Each type As ActivityType In LookUpActivityTypes(source.Activities, True)
+			If Not IsActivityTypeActive(type) Then Continue For
+			Dim target = LookUpActivityType(destination.Activities, type.Name)
+			If target Is Nothing Then
+				log.Add(New ValueProvider("Missing in the destination", "Activity type", GetActivityTypeId(type), Nothing, type.Name))
+				Continue For
+			End If
+			SetActivityTypeImage(target, GetActivityTypeImage(type))
+			log.Add(New ValueProvider("Image copied", "Activity type", GetActivityTypeId(type), GetActivityTypeId(target), GetActivityTypeDescription(type)))
+		Next
+	End Sub
+
 	''' <summary>
 	''' One entry of the log: what happened, up to four parts (kind, source key, destination key,
 	''' name) and when.
