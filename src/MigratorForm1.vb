@@ -586,6 +586,7 @@ Partial Public Class MigratorForm1
 	Friend Shared ReadOnly LogPath As String = Path.Combine(Path.GetTempPath(), "Migrator4Act.log")
 	Private log As List(Of ValueProvider)
 	Private errors As List(Of String)
+	Private failedActivities As List(Of Activity)
 
 	Private Sub cmdMigrate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdMigrate.Click
 		Dim refusal = Migrate()
@@ -604,11 +605,13 @@ Partial Public Class MigratorForm1
 		ApplyGeneralSetting("Paths", "Destination", txtDestinationPath.Text)
 		log = New List(Of ValueProvider)()
 		errors = New List(Of String)()
+		failedActivities = New List(Of Activity)()
 		Dim source As New ActFramework()
 		Dim destination As New ActFramework()
 		source.LogOn(txtSourcePath.Text)
 		destination.LogOn(txtDestinationPath.Text)
-		Dim steps As Action(Of ActFramework, ActFramework)() = {AddressOf CopyPickLists, AddressOf CopyHistoryTypes, AddressOf CopyActivityTypeImages}
+		Dim steps As Action(Of ActFramework, ActFramework)() = {AddressOf CopyPickLists, AddressOf CopyHistoryTypes, AddressOf CopyActivityTypeImages,
+			AddressOf CopyActivitySeries, AddressOf CopyActivities}
 		For Each copyStep In steps
 			Try
 				copyStep(source, destination)
@@ -639,6 +642,9 @@ Partial Public Class MigratorForm1
 		For Each entry In log
 			text.AppendLine(String.Join(vbTab, ReadWrappedTimestamp(entry), ReadWrappedValue(entry), ReadWrappedFirst(entry),
 				ReadWrappedSecond(entry), ReadWrappedThird(entry), ReadWrappedFourth(entry)))
+		Next
+		For i = 0 To GetActivityCount(failedActivities) - 1
+			text.AppendLine("Failed activity: " & CStr(GetActivityRegarding(failedActivities(i))))
 		Next
 		For i = 0 To GetStringListCount(errors) - 1
 			text.AppendLine("Error: " & CStr(GetStringText(errors(i))))
@@ -702,6 +708,112 @@ Partial Public Class MigratorForm1
 			End If
 			SetActivityTypeImage(target, GetActivityTypeImage(type))
 			log.Add(New ValueProvider("Image copied", "Activity type", GetActivityTypeId(type), GetActivityTypeId(target), GetActivityTypeDescription(type)))
+		Next
+	End Sub
+
+	''' <summary>
+	''' Step 4: copies each activity series with its items; an item's organizer and type are the
+	''' destination's own of the same name.
+	''' </summary>
+	Private Sub CopyActivitySeries(ByVal source As ActFramework, ByVal destination As ActFramework)
+		For s = 0 To GetActivitySeriesCount(source.ActivitySeries) - 1
+			Dim series = GetActivitySeriesAt(source.ActivitySeries, s)
+			Dim copy As New ActivitySeries.ActivitySeries()
+			SetActivitySeriesName(copy, GetActivitySeriesName(series))
+			SetActivitySeriesPrivate(copy, IsActivitySeriesPrivate(series))
+			SetActivitySeriesDescription(copy, GetActivitySeriesDescription(series))
+			SetActivitySeriesManagerName(copy, GetActivitySeriesManagerName(series))
+			Dim items = GetActivitySeriesItems(series)
+			For i = 0 To GetActivitySeriesItemCount(items) - 1
+				Dim item = GetActivitySeriesItemAt(items, i)
+				Dim itemCopy As New ActivitySeries.ActivitySeriesItem()
+				SetActivitySeriesItemAnchorOffset(itemCopy, GetActivitySeriesItemAnchorOffset(item))
+				SetActivitySeriesItemAnchorOffsetPeriod(itemCopy, GetActivitySeriesItemAnchorOffsetPeriod(item))
+				SetActivitySeriesItemRegarding(itemCopy, GetActivitySeriesItemRegarding(item))
+				SetActivitySeriesItemContacts(itemCopy, GetActivitySeriesItemContacts(item))
+				SetActivitySeriesItemBannerColor(itemCopy, GetActivitySeriesItemBannerColor(item))
+				SetActivitySeriesItemDuration(itemCopy, GetActivitySeriesItemDuration(item))
+				SetActivitySeriesItemAlarmed(itemCopy, IsActivitySeriesItemAlarmed(item))
+				SetActivitySeriesItemNoWeekends(itemCopy, IsActivitySeriesItemNoWeekends(item))
+				SetActivitySeriesItemTimeless(itemCopy, IsActivitySeriesItemTimeless(item))
+				SetActivitySeriesItemLeadMinutes(itemCopy, GetActivitySeriesItemLeadMinutes(item))
+				SetActivitySeriesItemPriority(itemCopy, GetActivitySeriesItemPriority(item))
+				Dim organizer = GetActivitySeriesItemOrganizer(item)
+				If organizer IsNot Nothing Then
+					Dim organizerName = CStr(GetCalendarDelegateGrantorName(organizer))
+					SetActivitySeriesItemOrganizer(itemCopy, destination.CalendarDelegates.Grantors.Find(Function(g) g.Name = organizerName))
+				End If
+				Dim type As ActivityType = GetActivitySeriesItemType(item)
+				If type IsNot Nothing Then SetActivitySeriesItemType(itemCopy, LookUpActivityType(destination.Activities, type.Name))
+				Dim index = AddActivitySeriesItem(GetActivitySeriesItems(copy), itemCopy)
+				log.Add(New ValueProvider("Copied", "Activity series item", GetActivitySeriesItemKey(item), GetActivitySeriesItemKey(itemCopy), CStr(GetActivitySeriesName(series)) & " #" & index))
+			Next
+			destination.ActivitySeries.Add(copy)
+			log.Add(New ValueProvider("Copied", "Activity series", GetActivitySeriesKey(series), GetActivitySeriesKey(copy), GetActivitySeriesName(series)))
+		Next
+	End Sub
+
+	''' <summary>
+	''' Step 5: copies every activity onto a new template of the destination, then gives the copy
+	''' the source's exceptions. With chkTestUpdateAfterEveryField checked, the template is updated
+	''' after every field, so that a failure names its field. A failed activity is kept and logged.
+	''' </summary>
+	Private Sub CopyActivities(ByVal source As ActFramework, ByVal destination As ActFramework)
+		Dim everyField = chkTestUpdateAfterEveryField.Checked
+		log.Add(New ValueProvider("Found", "Users in the destination", Nothing, Nothing, CountItems(ReadUsers(destination.Users))))
+		Dim list = QueryActivityList(GetActivities(source), New ActivitySortCriteria(), New IActivityFilterCriteria() {}, Date.MinValue, Date.MaxValue)
+		For a = 0 To GetActivityListCount(list) - 1
+			Dim activity As Activity = GetActivityListItem(list, a)
+			Dim template As New ActivityTemplate(destination.Activities)
+			Dim field = Sub(name As String, copyField As Action)
+							copyField()
+							If Not everyField Then Return
+							Try
+								CommitUpdate(template)
+							Catch ex As Exception
+								Throw New InvalidOperationException("Field " & name & ": " & ex.Message, ex)
+							End Try
+						End Sub
+			Try
+				field("Type", Sub() SetTemplateType(template, LookUpActivityType(destination.Activities, ReadActivityType(activity).Name)))
+				field("Start time", Sub() template.StartTime = activity.StartTime)
+				field("End time", Sub() SetActivityEndTime(template, activity.EndTime))
+				field("Regarding", Sub() SetRegarding(template, GetActivityRegarding(activity)))
+				field("Details", Sub() SetDetails(template, ReadDetails(activity)))
+				field("Location", Sub() SetLocation(template, ReadLocation(activity)))
+				field("Private", Sub() SetIsPrivate(template, ReadIsPrivate(activity)))
+				field("Priority", Sub() SetPriority(template, ReadPriority(activity)))
+				field("Banner colour", Sub() SetBannerColor(template, ReadBannerColor(activity)))
+				field("All-day banner", Sub() SetUseAllDayBanner(template, ReadUseAllDayBanner(activity)))
+				field("Organizer", Sub() SetOrganizer(template, LookUpGrantorByAccessorId(ReadCalendarDelegates(destination), ReadOrganizeUserId(activity))))
+				field("Recurrence", Sub() SetRecurSpec(template, ReadRecurSpec(activity)))
+				field("Time zone", Sub() SetActivityTimeZone(template, ReadActivityTimeZone(activity)))
+				field("Cleared", Sub() SetIsCleared(template, IsActivityCleared(activity)))
+				field("Event", Sub() SetIsEvent(template, ReadIsEvent(activity)))
+				field("Timeless", Sub() SetIsTimeless(template, ReadIsTimeless(activity)))
+				field("Creator and record manager", Sub()
+									 Dim creator = LookUpUser(destination.Users, ReadCreateUserId(activity))
+									 If creator Is Nothing Then Return
+									 ApplyCreateUserId(template, ReadCreateUserId(activity))
+									 SetRecordManagerId(template, ReadCreateUserId(activity))
+									 log.Add(New ValueProvider("Creator", "User", ReadCreateUserId(activity), ReadMyRecord(creator), ReadScheduledBy(activity)))
+								 End Sub)
+				field("Contacts", Sub() SetTemplateContacts(template, ReadActivityContacts(activity)))
+				field("Companies", Sub() ApplyCompanies(template, ReadCompanies(activity)))
+				field("Groups", Sub() ApplyGroups(template, ReadGroups(activity)))
+				field("Attachment", Sub() If ReadHasAttachment(activity) Then SetAttachment(template, ReadAttachment(activity)))
+				CommitUpdate(template)
+				Dim copy = GetActivityListItem(QueryActivityInstances(destination.Activities, {ReadActivityId(template)}), 0)
+				ApplyActivityExceptions(destination.Activities, copy, GetActivityClearedDates(activity), ReadAlarmClearedDates(activity), ReadDeletedDates(activity), ReadStatusExceptions(activity))
+				log.Add(New ValueProvider("Copied", "Activity", GetActivityId(activity), GetActivityId(copy), ReadRegarding(template)))
+				Dim contacts = ReadTemplateContacts(template)
+				For c = 0 To CountActivityContacts(contacts) - 1
+					log.Add(New ValueProvider("Attendee", "Contact", ReadContactKey(GetContactAt(contacts, c)), Nothing, ReadRegarding(template)))
+				Next
+			Catch ex As Exception
+				failedActivities.Add(activity)
+				log.Add(New ValueProvider("Failed: " & ex.Message, "Activity", GetActivityId(activity), Nothing, GetActivityRegarding(activity)))
+			End Try
 		Next
 	End Sub
 

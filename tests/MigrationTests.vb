@@ -1,7 +1,3 @@
-Imports Act.Framework.Activities
-Imports Act.Framework.Histories
-Imports Act.Framework.PickLists
-
 Public Class MigrationTests
     <Fact>
     Public Sub EmptyPathIsRefusedBeforeAnythingRuns()

@@ -1,5 +1,3 @@
-Imports Act.Framework
-
 ''' <summary>
 ''' Opens in-memory databases through the SDK stand-in and runs the migration between them.
 ''' </summary>
