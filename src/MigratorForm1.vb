@@ -587,6 +587,7 @@ Partial Public Class MigratorForm1
 	Private log As List(Of ValueProvider)
 	Private errors As List(Of String)
 	Private failedActivities As List(Of Activity)
+	Private failedHistories As List(Of History)
 
 	Private Sub cmdMigrate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdMigrate.Click
 		Dim refusal = Migrate()
@@ -606,12 +607,13 @@ Partial Public Class MigratorForm1
 		log = New List(Of ValueProvider)()
 		errors = New List(Of String)()
 		failedActivities = New List(Of Activity)()
+		failedHistories = New List(Of History)()
 		Dim source As New ActFramework()
 		Dim destination As New ActFramework()
 		source.LogOn(txtSourcePath.Text)
 		destination.LogOn(txtDestinationPath.Text)
 		Dim steps As Action(Of ActFramework, ActFramework)() = {AddressOf CopyPickLists, AddressOf CopyHistoryTypes, AddressOf CopyActivityTypeImages,
-			AddressOf CopyActivitySeries, AddressOf CopyActivities}
+			AddressOf CopyActivitySeries, AddressOf CopyActivities, AddressOf CopyHistories, AddressOf CopyCustomEntities}
 		For Each copyStep In steps
 			Try
 				copyStep(source, destination)
@@ -645,6 +647,9 @@ Partial Public Class MigratorForm1
 		Next
 		For i = 0 To GetActivityCount(failedActivities) - 1
 			text.AppendLine("Failed activity: " & CStr(GetActivityRegarding(failedActivities(i))))
+		Next
+		For i = 0 To GetHistoryCount(failedHistories) - 1
+			text.AppendLine("Failed history: " & CStr(GetHistoryRegarding(failedHistories(i))))
 		Next
 		For i = 0 To GetStringListCount(errors) - 1
 			text.AppendLine("Error: " & CStr(GetStringText(errors(i))))
@@ -814,6 +819,76 @@ Partial Public Class MigratorForm1
 				failedActivities.Add(activity)
 				log.Add(New ValueProvider("Failed: " & ex.Message, "Activity", GetActivityId(activity), Nothing, GetActivityRegarding(activity)))
 			End Try
+		Next
+	End Sub
+
+	''' <summary>
+	''' Step 6: adds the source's histories whose ID the destination lacks.
+	''' </summary>
+	Private Sub CopyHistories(ByVal source As ActFramework, ByVal destination As ActFramework)
+		Dim sourceList As HistoryList = QueryHistories(GetHistories2(source), New HistorySortCriteria() {}, Nothing, AggregationType.None, New IFilterCriteria() {}, True)
+		Dim destinationList As HistoryList = QueryHistories(GetHistories2(destination), New HistorySortCriteria() {}, Nothing, AggregationType.None, New IFilterCriteria() {}, True)
+		Dim known As New HashSet(Of Guid)()
+		For i = 0 To destinationList.Count - 1
+			known.Add(GetHistoryId(GetHistoryListItem(destinationList, i)))
+		Next
+		For i = 0 To sourceList.Count - 1
+			Dim history As History = GetHistoryListItem(sourceList, i)
+			If known.Contains(GetHistoryId(history)) Then Continue For
+			Try
+				destination.Histories.Items.Add(New History With {.ID = GetHistoryId(history), .Regarding = GetHistoryRegarding(history)})
+				log.Add(New ValueProvider("Copied", "History", GetHistoryId(history), GetHistoryId(history), GetHistoryRegarding(history)))
+			Catch ex As Exception
+				failedHistories.Add(history)
+				log.Add(New ValueProvider("Failed: " & ex.Message, "History", GetHistoryId(history), Nothing, GetHistoryRegarding(history)))
+			End Try
+		Next
+		ReleaseComponent(sourceList)
+		ReleaseComponent(destinationList)
+	End Sub
+
+	''' <summary>
+	''' Step 7, with chkCustomEntities checked: copies each custom entity, its fields but the
+	''' calculated ones, and its records that match CustomEntityQuery (a filter expression; empty
+	''' takes all). With chkDeleteAfterTransferring checked, each copied record leaves the source.
+	''' </summary>
+	Private Sub CopyCustomEntities(ByVal source As ActFramework, ByVal destination As ActFramework)
+		If Not chkCustomEntities.Checked Then Return
+		For d = 0 To GetCustomEntityDescriptorCount(source.CustomEntities) - 1
+			Dim manager As New CustomEntityManager(Of CustomSubEntity)(source.CustomEntities(d))
+			Dim entity = GetManagedCustomSubEntity(manager)
+			Dim name = CStr(GetCustomEntityDescriptorName(entity))
+			Dim target = destination.CustomEntities.Find(Function(c) c.Name = name)
+			If target Is Nothing Then
+				target = New CustomEntityDescriptor With {.Name = name, .DisplayName = GetCustomEntityDisplayName(entity),
+					.ParentEntity = GetCustomEntityParent(entity), .Description = GetCustomEntityDescription(entity)}
+				destination.CustomEntities.Add(target)
+			End If
+			Dim fields = GetMutableEntityFieldDescriptors(manager)
+			Dim copiedFields As New List(Of DBFieldDescriptor)()
+			For f = 0 To GetReadOnlyCollectionCount(fields) - 1
+				Dim field As FieldDescriptor = GetFieldDescriptorAt(fields, f)
+				Dim id = GetFieldDescriptorId(field)
+				If Not String.IsNullOrEmpty(GetColumnCalcDefinition(field.Column)) Then
+					log.Add(New ValueProvider("Calculated, not copied", "Field", id, GetDataTypeEnum(GetColumnDataType(field.Column)), name & "." & field.Name & " = " & CStr(GetColumnCalcDisplay(field.Column))))
+					Continue For
+				End If
+				copiedFields.Add(field)
+				If Not target.Fields.Exists(Function(x) x.Id = id) Then target.AddField(New FieldDescriptor With {.Id = id, .Name = field.Name, .FieldDataType = GetFieldDescriptorDataType(field)})
+			Next
+			log.Add(New ValueProvider("Fields copied", "Custom entity", GetDBFieldDescriptorCount(copiedFields), Nothing, name))
+			Dim records = manager.GetSubEntities(CustomEntityQuery)
+			For Each record In records
+				Dim row = target.Records.NewRow()
+				For Each field As FieldDescriptor In copiedFields
+					row(field.Name) = GetDataRowItem(record.Row, record.Row.Table.Columns(field.Name).Ordinal)
+				Next
+				target.Records.Rows.Add(row)
+				log.Add(New ValueProvider(If(chkDeleteAfterTransferring.Checked, "Moved", "Copied"), "Custom entity record", Nothing, target.Records.Rows.Count - 1, name & ": " & String.Join(", ", row.ItemArray)))
+				If chkDeleteAfterTransferring.Checked Then DeleteDataRow(record.Row)
+			Next
+			source.CustomEntities(d).Records.AcceptChanges()
+			log.Add(New ValueProvider("Records copied", "Custom entity", GetCustomSubEntityListCount(records), Nothing, name))
 		Next
 	End Sub
 
