@@ -521,6 +521,7 @@ Partial Public Class MigratorForm1
 	''' <summary>
 	''' The start: the licence check stays in force, and only an activated licence opens the window.
 	''' </summary>
+	<STAThread>
 	Public Shared Sub Main()
 		AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf OnUnhandledException
 		Dim license = ReadLicenseInstance()

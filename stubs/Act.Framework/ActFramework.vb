@@ -178,8 +178,8 @@ Namespace Act.Framework.Histories
         Public ReadOnly Items As New List(Of History)()
         Public ReadOnly HistoryTypes As New List(Of HistoryType)()
 
-        ''' <summary>A snapshot of the histories; the criteria and the company are not modelled.</summary>
-        Public Function GetHistories(ByVal sortCriteria As HistorySortCriteria(), ByVal company As Companies.Company, ByVal aggregation As ComponentModel.AggregationType, ByVal filterCriteria As IFilterCriteria(), ByVal includePrivate As Boolean) As HistoryList
+        ''' <summary>A snapshot of all the histories; criteria, company, aggregation and flag are not modelled.</summary>
+        Public Function GetHistories(ByVal sortCriteria As HistorySortCriteria(), ByVal company As Companies.Company, ByVal aggregation As ComponentModel.AggregationType, ByVal filterCriteria As IFilterCriteria(), ByVal flag As Boolean) As HistoryList
             Return New HistoryList(New List(Of History)(Items))
         End Function
 
