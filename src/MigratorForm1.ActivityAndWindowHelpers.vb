@@ -21,7 +21,6 @@ Imports Act.Framework.Financial
 Partial Public Class MigratorForm1
     Inherits System.Windows.Forms.Form
 
-#Region "Code Obfuscation"
     ''' <summary>
     ''' Every helper takes Object and casts with DirectCast, which never converts. An argument of
     ''' the wrong type throws InvalidCastException. Nothing passes the cast and then throws
@@ -454,6 +453,5 @@ Partial Public Class MigratorForm1
     Friend Shared Sub SetDestinationPathTextBox(ByVal item As Object, ByVal value As Object)
         DirectCast(item, MigratorForm1).txtDestinationPath = DirectCast(value, TextBox)
     End Sub
-#End Region
 
 End Class
