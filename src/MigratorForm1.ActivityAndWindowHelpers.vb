@@ -235,8 +235,8 @@ Partial Public Class MigratorForm1
     ''' SetActivityExceptions' parameter order. Each value must already be an array of that exact
     ''' element type, and a List(Of Date) fails the cast.
     ''' </summary>
-    Friend Shared Sub ApplyActivityExceptions(ByVal item As Object, ByVal activity As Object, ByVal firstDates As Object, ByVal secondDates As Object, ByVal thirdDates As Object, ByVal exceptions As Object)
-        DirectCast(item, Act.Framework.Activities.ActivityManager).SetActivityExceptions(DirectCast(activity, Act.Framework.Activities.IActivity), DirectCast(firstDates, Date()), DirectCast(secondDates, Date()), DirectCast(thirdDates, Date()), DirectCast(exceptions, Act.Framework.Activities.StatusException()))
+    Friend Shared Sub ApplyActivityExceptions(ByVal item As Object, ByVal activity As Object, ByVal clearedDates As Object, ByVal alarmClearedDates As Object, ByVal deletedDates As Object, ByVal statusExceptions As Object)
+        DirectCast(item, Act.Framework.Activities.ActivityManager).SetActivityExceptions(DirectCast(activity, Act.Framework.Activities.IActivity), DirectCast(clearedDates, Date()), DirectCast(alarmClearedDates, Date()), DirectCast(deletedDates, Date()), DirectCast(statusExceptions, Act.Framework.Activities.StatusException()))
     End Sub
     Friend Shared Function ReadActivityId(ByVal item As Object) As Guid
         Return DirectCast(item, Act.Framework.Activities.ActivityTemplate).ActivityId

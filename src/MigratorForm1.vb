@@ -112,7 +112,7 @@ Partial Public Class MigratorForm1
 		Return DirectCast(instance, Act.Framework.Histories.History).ID
 	End Function
 
-	Friend Shared Function GetHistories2(ByVal instance As Object) As Object
+	Friend Shared Function GetHistories(ByVal instance As Object) As Object
 		Return DirectCast(instance, Act.Framework.ActFramework).Histories
 	End Function
 
@@ -475,8 +475,8 @@ Partial Public Class MigratorForm1
 		Return DirectCast(instance, Act.Framework.MetaData.DataType).DataTypeEnum
 	End Function
 
-	Friend Shared Sub ApplyGeneralSetting(ByVal first As Object, ByVal second As Object, ByVal third As Object)
-		General.WckUZ8LqPt(first, second, third)
+	Friend Shared Sub ApplyGeneralSetting(ByVal section As Object, ByVal key As Object, ByVal value As Object)
+		General.WckUZ8LqPt(section, key, value)
 	End Sub
 
 	Friend Shared Function GetCustomEntityDisplayName(ByVal instance As Object) As Object
@@ -828,8 +828,8 @@ Partial Public Class MigratorForm1
 	''' Step 6: adds the source's histories whose ID the destination lacks.
 	''' </summary>
 	Private Sub CopyHistories(ByVal source As ActFramework, ByVal destination As ActFramework)
-		Dim sourceList As HistoryList = QueryHistories(GetHistories2(source), New HistorySortCriteria() {}, Nothing, AggregationType.None, New IFilterCriteria() {}, True)
-		Dim destinationList As HistoryList = QueryHistories(GetHistories2(destination), New HistorySortCriteria() {}, Nothing, AggregationType.None, New IFilterCriteria() {}, True)
+		Dim sourceList As HistoryList = QueryHistories(GetHistories(source), New HistorySortCriteria() {}, Nothing, AggregationType.None, New IFilterCriteria() {}, True)
+		Dim destinationList As HistoryList = QueryHistories(GetHistories(destination), New HistorySortCriteria() {}, Nothing, AggregationType.None, New IFilterCriteria() {}, True)
 		Dim known As New HashSet(Of Guid)()
 		For i = 0 To destinationList.Count - 1
 			known.Add(GetHistoryId(GetHistoryListItem(destinationList, i)))
