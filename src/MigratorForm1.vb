@@ -660,7 +660,7 @@ Partial Public Class MigratorForm1
 	End Function
 
 	''' <summary>
-	''' Step 1: adds the items that the destination's pick list of the same name lacks.
+	''' Adds the items that the destination's pick list of the same name lacks.
 	''' </summary>
 	Private Sub CopyPickLists(ByVal source As ActFramework, ByVal destination As ActFramework)
 		For Each list In source.PickLists
@@ -683,7 +683,7 @@ Partial Public Class MigratorForm1
 	End Sub
 
 	''' <summary>
-	''' Step 2: hands the source's custom history types to the destination.
+	''' Hands the source's custom history types to the destination.
 	''' </summary>
 	Private Sub CopyHistoryTypes(ByVal source As ActFramework, ByVal destination As ActFramework)
 		Dim types = source.Histories.HistoryTypes
@@ -701,7 +701,7 @@ Partial Public Class MigratorForm1
 	End Sub
 
 	''' <summary>
-	''' Step 3: gives the destination's activity types the images of the source's active types of
+	''' Gives the destination's activity types the images of the source's active types of
 	''' the same name.
 	''' </summary>
 	Private Sub CopyActivityTypeImages(ByVal source As ActFramework, ByVal destination As ActFramework)
@@ -718,7 +718,7 @@ Partial Public Class MigratorForm1
 	End Sub
 
 	''' <summary>
-	''' Step 4: copies each activity series with its items; an item's organizer and type are the
+	''' Copies each activity series with its items; an item's organizer and type are the
 	''' destination's own of the same name.
 	''' </summary>
 	Private Sub CopyActivitySeries(ByVal source As ActFramework, ByVal destination As ActFramework)
@@ -760,7 +760,7 @@ Partial Public Class MigratorForm1
 	End Sub
 
 	''' <summary>
-	''' Step 5: copies every activity onto a new template of the destination, then gives the copy
+	''' Copies every activity onto a new template of the destination, then gives the copy
 	''' the source's exceptions. With chkTestUpdateAfterEveryField checked, the template is updated
 	''' after every field, so that a failure names its field. A failed activity is kept and logged.
 	''' </summary>
@@ -825,7 +825,7 @@ Partial Public Class MigratorForm1
 	End Sub
 
 	''' <summary>
-	''' Step 6: adds the source's histories whose ID the destination lacks.
+	''' Adds the source's histories whose ID the destination lacks.
 	''' </summary>
 	Private Sub CopyHistories(ByVal source As ActFramework, ByVal destination As ActFramework)
 		Dim sourceList As HistoryList = QueryHistories(GetHistories(source), New HistorySortCriteria() {}, Nothing, AggregationType.None, New IFilterCriteria() {}, True)
@@ -850,7 +850,7 @@ Partial Public Class MigratorForm1
 	End Sub
 
 	''' <summary>
-	''' Step 7, with chkCustomEntities checked: copies each custom entity, its fields but the
+	''' With chkCustomEntities checked: copies each custom entity, its fields but the
 	''' calculated ones, and its records that match CustomEntityQuery (a filter expression; empty
 	''' takes all). With chkDeleteAfterTransferring checked, each copied record leaves the source.
 	''' </summary>
